@@ -58,7 +58,7 @@ namespace PDFConverterX
     [TypeLibType(TypeLibTypeFlags.FControl)]
     [Guid("F8973950-2E29-40A9-B4A7-95647C2CC053")]
     [ComSourceInterfaces(typeof(__PDFX))]
-    public class PDFXClass : _PDFX, PDFX, __PDFX_Event
+    public class PDFXClass : _PDFX, __PDFX_Event
     {
         /// <summary>
         /// Each DispId here must match the one on _PDFX. Calls go through IDispatch, so a mismatch
@@ -95,6 +95,24 @@ namespace PDFConverterX
         [MethodImpl(MethodImplOptions.InternalCall)]
         [DispId(1610809692)]
         public virtual extern void ShowRegistration();
+
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_OnError(__PDFX_OnErrorEventHandler handler);
+
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_OnError(__PDFX_OnErrorEventHandler handler);
+    }
+
+    /// <summary>
+    /// The event face of __PDFX: subscribing to OnError advises a sink on the control's connection
+    /// point through __PDFX_EventProvider.
+    /// </summary>
+    [ComVisible(false)]
+    public interface __PDFX_Event
+    {
+        void add_OnError(__PDFX_OnErrorEventHandler handler);
+
+        void remove_OnError(__PDFX_OnErrorEventHandler handler);
     }
     
     /// <summary>
@@ -125,7 +143,6 @@ namespace PDFConverterX
     /// pass both arguments through unchanged.
     /// </summary>
     [ComVisible(false)]
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     public delegate void __PDFX_OnErrorEventHandler(
                 [In()]
                 [Out()]
@@ -170,6 +187,35 @@ namespace PDFConverterX
                 return;
             }
             return;
+        }
+    }
+
+    internal sealed partial class __PDFX_EventProvider
+    {
+        /// <summary>
+        /// Unadvises every sink still attached and releases the connection point, as remove_OnError
+        /// does for the last listener.
+        /// </summary>
+        private void Finalize()
+        {
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if (m_ConnectionPoint != null)
+                {
+                    foreach (__PDFX_SinkHelper sinkHelper in m_aEventSinkHelpers!)
+                    {
+                        m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(m_ConnectionPoint);
+                }
+                m_ConnectionPoint = null;
+                m_aEventSinkHelpers = null;
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
         }
     }
 }
