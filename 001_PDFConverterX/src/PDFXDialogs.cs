@@ -1,0 +1,10 @@
+namespace PDFConverterX
+{
+    public partial class PDFX
+    {
+        public void ShowConvertPDFDialog() { }
+        public void ShowConvertPDFAdvancedDialog() { }
+        public void ShowAbout() { }
+        public void ShowRegistration() { }
+    }
+}
