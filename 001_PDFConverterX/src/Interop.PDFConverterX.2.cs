@@ -71,7 +71,7 @@ public void remove_OnError(__PDFX_OnErrorEventHandler handler)
 System.Threading.Monitor.Enter(this);
 try
 {
-int count = m_aEventSinkHelpers!.Count;
+int count = m_aEventSinkHelpers?.Count ?? 0;
 int index = 0;
 if (0 < count)
 {

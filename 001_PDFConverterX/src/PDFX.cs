@@ -164,7 +164,7 @@ namespace PDFConverterX
             }
             if (lErr == 0)
             {
-                if (LastPage > SII_PDF.GetNumPages(ref handle) || FirstPage < 0)
+                if (LastPage >= SII_PDF.GetNumPages(ref handle) || FirstPage < 0 || FirstPage > LastPage)
                 {
                     ret = -9;
                     err = "PDFCX: Invalid arguments";

@@ -5,8 +5,9 @@ using Xunit;
 namespace PDFConverterX.Tests
 {
     /// <summary>
-    /// PDFX.ConvertPDFToFile and the text settings, on the core library's stand-in. pages.pdf has three
-    /// pages of text; locked.pdf is the same file behind the user password "user".
+    /// PDFX.ConvertPDFToFile, the text settings and the OnError event provider, on the core library's
+    /// stand-in. pages.pdf has three pages of text; locked.pdf is the same file behind the user password
+    /// "user".
     /// </summary>
     public class PDFXTests
     {
@@ -70,6 +71,12 @@ namespace PDFConverterX.Tests
             Assert.Equal(-0.5, control.tsLineMinDeltaX);
             Assert.Equal(2, control.tsBlockMaxSpacing);
             Assert.Equal(0.09, control.tsWordDefMinSpaceWidth);
+        }
+
+        [Fact]
+        public void RemovingAnOnErrorHandlerNeverAddedDoesNothing()
+        {
+            new __PDFX_EventProvider(null!).remove_OnError((ref int lErr, ref string sErr) => { });
         }
     }
 }

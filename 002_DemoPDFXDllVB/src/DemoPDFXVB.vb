@@ -40,8 +40,8 @@ Public Class DemoPDFXVB
         bIgnoreProtect = True
         sPasswordUser = ""
         sPasswordOwner = ""
-        ' Page indexes start at zero, so 0 is the first page. lLastPage is only checked against
-        ' the page count.
+        ' Page indexes start at zero, so 0 is the first page. lLastPage must be below the page
+        ' count and not below lFirstPage.
         lFirstPage = 0
         lLastPage = 0
         ' 1 writes a text file and 2 an HTML file. Any other value converts nothing and returns

@@ -285,10 +285,10 @@ Module modPDFDllInterface
         ' **************************************************************************
         ' * Check arguments                                                        *
         ' **************************************************************************
-        If lLastPage > lNumPages Or lFirstPage < 0 Then
-            ' Reached when lLastPage is above the page count or lFirstPage is negative. For a
-            ' 3-page file, lLastPage values 0 to 3 pass. The order of the two page numbers is not
-            ' compared here.
+        If lLastPage >= lNumPages Or lFirstPage < 0 Or lFirstPage > lLastPage Then
+            ' Reached when lLastPage is not below the page count (pages count from 0), lFirstPage
+            ' is negative, or lFirstPage is above lLastPage. For a 3-page file, lLastPage values 0
+            ' to 2 pass.
             lRet = -9
             sErr = "PDFCX: Invalid arguments"
             Call pdfClosePDF(lHandle)

@@ -71,10 +71,10 @@ Public Class DemoPDFXCtrlVB
             Exit Sub
         End If
         If (rbTextOutput.Checked) Then
-            sFileOUT = PickFile("Select Target (Text) File", "Text File(*.TXT)|*.TXT", 0)
+            sFileOUT = PickFile("Save Target (Text) File", "Text File(*.TXT)|*.TXT", 0)
             sType = FT_TXT
         Else
-            sFileOUT = PickFile("Select Target (Text) File", "HTML File(*.HTM;*.HTML)|*.HTM;*.HTML", 0)
+            sFileOUT = PickFile("Save Target (Text) File", "HTML File(*.HTM;*.HTML)|*.HTM;*.HTML", 0)
             sType = FT_HTML
         End If
         If StrComp(sFileOUT, "") = 0 Then
@@ -106,10 +106,11 @@ Public Class DemoPDFXCtrlVB
             ' The single entered password is passed as both the user and the owner password.
             lR = ConvertPDFToFile(sOriginalFile, sTargetFile, True, sPassword, sPassword, lFirstPage, lLastPage, lTargetFileType, sErr)
             If lR = 0 Then
-                ' A zero result with no target file on disk is turned into -100, so the caller
-                ' never reports success without output.
+                ' A zero result with no target file on disk is turned into -100 with its own
+                ' message, so the caller never reports success without output.
                 If FileExists(sTargetFile) = False Then
                     lR = -100
+                    sErr = "The target file was not created:" + vbLf + "  " + sTargetFile
                 End If
             End If
             If lR = -7 Or lR = -8 Then
@@ -137,8 +138,8 @@ Public Class DemoPDFXCtrlVB
         ' earlier runs or its dialogs left on it.
         Pdfx1.InputFile = sInputFile
         Pdfx1.OutputFile = sOutputFile
-        Pdfx1.PasswordOwner = sPasswordUser
-        Pdfx1.PasswordUser = sPasswordOwner
+        Pdfx1.PasswordOwner = sPasswordOwner
+        Pdfx1.PasswordUser = sPasswordUser
         Pdfx1.TargetFileType = lTargetFileType
         Pdfx1.FirstPage = lFirstPage
         Pdfx1.LastPage = lLastPage
@@ -162,11 +163,11 @@ Public Class DemoPDFXCtrlVB
             dlg.FilterIndex = lFilterIndex
             opendlg.FilterIndex = lFilterIndex
             dlg.FileName = ""
-            dlg.CheckFileExists = True
+            dlg.CheckFileExists = False
             dlg.ValidateNames = False
             opendlg.ValidateNames = False
-            ' Only titles containing "save" in any case get the save dialog. The titles passed in
-            ' this class do not, so both picks use the open dialog.
+            ' Only titles containing "save" in any case get the save dialog, which also takes a
+            ' name that does not exist yet. In this class those are the target file picks.
             If InStr(1, sTitle, "save", CompareMethod.Text) <> 0 Then
                 dlg.ShowDialog()
                 PickFile = dlg.FileName
@@ -178,6 +179,9 @@ Public Class DemoPDFXCtrlVB
             ' A failing dialog yields an empty name, the same value a cancelled pick gives, so
             ' callers treat both as cancel.
             PickFile = ""
+        Finally
+            dlg.Dispose()
+            opendlg.Dispose()
         End Try
     End Function
 
