@@ -177,16 +177,14 @@ namespace PDFConverterX
         /// the event is dropped silently. Both arguments are ref, so a handler may change the error
         /// code or message, and the control sees the change.
         /// </summary>
-        public void OnError(ref int a, ref string b)
+        public void OnError(ref int lErr, ref string sErr)
         {
             // This check avoids a null invocation when the control raises an error before anyone
             // subscribes.
-            if ((m_OnErrorDelegate != null))
+            if (m_OnErrorDelegate != null)
             {
-                m_OnErrorDelegate(ref a, ref b);
-                return;
+                m_OnErrorDelegate(ref lErr, ref sErr);
             }
-            return;
         }
     }
 

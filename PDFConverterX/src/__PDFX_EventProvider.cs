@@ -10,29 +10,8 @@ private System.Collections.ArrayList? m_aEventSinkHelpers;
 private System.Runtime.InteropServices.UCOMIConnectionPoint? m_ConnectionPoint;
 private void Init()
 {
-System.Runtime.InteropServices.UCOMIConnectionPoint? connectionPoint = null;
-System.Guid eventInterfaceId = new System.Guid(
-new byte[] {
-73, 
-128, 
-197, 
-240, 
-147, 
-197, 
-92, 
-66, 
-180, 
-121, 
-173, 
-174, 
-95, 
-62, 
-60, 
-40
-});
-
-m_ConnectionPointContainer!.FindConnectionPoint(ref eventInterfaceId, out connectionPoint);
-m_ConnectionPoint = connectionPoint;
+System.Guid eventInterfaceId = typeof(__PDFX).GUID;
+m_ConnectionPointContainer!.FindConnectionPoint(ref eventInterfaceId, out m_ConnectionPoint);
 m_aEventSinkHelpers = new System.Collections.ArrayList();
 
 }
@@ -49,10 +28,8 @@ Init();
 }
 
 __PDFX_SinkHelper sinkHelper = new __PDFX_SinkHelper();
-int cookie = 0;
-m_ConnectionPoint!.Advise(sinkHelper, out cookie);
 // Unadvise needs this cookie to detach the sink.
-sinkHelper.m_dwCookie = cookie;
+m_ConnectionPoint!.Advise(sinkHelper, out sinkHelper.m_dwCookie);
 
 sinkHelper.m_OnErrorDelegate = handler;
 m_aEventSinkHelpers!.Add(sinkHelper);
@@ -80,7 +57,7 @@ do
 
 __PDFX_SinkHelper sinkHelper = (__PDFX_SinkHelper)m_aEventSinkHelpers![index]!;
 // Only the first matching sink is removed, even if the handler was added twice.
-if (sinkHelper.m_OnErrorDelegate != null && sinkHelper.m_OnErrorDelegate!.Equals(handler))
+if (sinkHelper.m_OnErrorDelegate != null && sinkHelper.m_OnErrorDelegate.Equals(handler))
 {
 m_aEventSinkHelpers.RemoveAt(index);
 m_ConnectionPoint!.Unadvise(sinkHelper.m_dwCookie);
