@@ -22,7 +22,7 @@ Public Class DemoPDFXVB
         Dim lErr As Integer
         Dim sErr As String
 
-        Dim lInputFileType As Integer
+        Dim lTargetFileType As Integer
         Dim bIgnoreProtect As Boolean
 
         Dim sInputFile As String
@@ -46,12 +46,12 @@ Public Class DemoPDFXVB
         lLastPage = 0
         ' 1 writes a text file and 2 an HTML file. Any other value converts nothing and returns
         ' -11.
-        lInputFileType = 1
+        lTargetFileType = 1
 
         '-- call the dll interface routine
         '-- refer to the documentation for more information 
         '-- on using the PDFDLL.DLL low level functions
-        lErr = ConvertPDFToFile(sInputFile, sOutputFile, bIgnoreProtect, sPasswordUser, sPasswordOwner, lFirstPage, lLastPage, lInputFileType, sErr)
+        lErr = ConvertPDFToFile(sInputFile, sOutputFile, bIgnoreProtect, sPasswordUser, sPasswordOwner, lFirstPage, lLastPage, lTargetFileType, sErr)
 
         ' Zero is success. Every failure code is negative and comes with sErr set.
         If (lErr = 0) Then
