@@ -63,7 +63,7 @@ Public Class DemoPDFXCtrlVB
         Dim lR As Integer
         Dim sFileIN As String
         Dim sFileOUT As String
-        Dim sType As Integer
+        Dim lTargetFileType As Integer
         Dim sErr As String
 
         sFileIN = PickFile("Select PDF File", "PDF File(*.PDF)|*.PDF", 0)
@@ -72,16 +72,16 @@ Public Class DemoPDFXCtrlVB
         End If
         If (rbTextOutput.Checked) Then
             sFileOUT = PickFile("Save Target (Text) File", "Text File(*.TXT)|*.TXT", 0)
-            sType = FT_TXT
+            lTargetFileType = FT_TXT
         Else
             sFileOUT = PickFile("Save Target (Text) File", "HTML File(*.HTM;*.HTML)|*.HTM;*.HTML", 0)
-            sType = FT_HTML
+            lTargetFileType = FT_HTML
         End If
         If StrComp(sFileOUT, "") = 0 Then
             Exit Sub
         End If
 
-        lR = PerformConversionItemPDFX(sFileIN, sFileOUT, True, "", "", 0, 0, sType, sErr)
+        lR = PerformConversionItemPDFX(sFileIN, sFileOUT, True, "", "", 0, 0, lTargetFileType, sErr)
 
         ' Zero is the only success code; any other value shows the text in sErr.
         If lR = 0 Then
@@ -127,13 +127,9 @@ Public Class DemoPDFXCtrlVB
         End While
         PerformConversionItemPDFX = lR
     End Function
-    Function ConvertPDFToFile(ByVal sInputFile As String, ByVal sOutputFile As String, ByVal bIgnoreProtect As Boolean, ByVal sPasswordUser As String, ByVal sPasswordOwner As String, ByVal lFirstPage As Integer, ByVal lLastPage As Integer, ByVal lTargetFileType As Integer, ByRef SErr As String) As Integer
-        Dim bAsk As Boolean
+    Function ConvertPDFToFile(ByVal sInputFile As String, ByVal sOutputFile As String, ByVal bIgnoreProtect As Boolean, ByVal sPasswordUser As String, ByVal sPasswordOwner As String, ByVal lFirstPage As Integer, ByVal lLastPage As Integer, ByVal lTargetFileType As Integer, ByRef sErr As String) As Integer
         Dim lRet As Integer
-        Dim sErrLocal As String
 
-        bAsk = False
-        sErrLocal = ""
         ' Every setting is written before each conversion, because Pdfx1 keeps whatever values
         ' earlier runs or its dialogs left on it.
         Pdfx1.InputFile = sInputFile
@@ -147,7 +143,7 @@ Public Class DemoPDFXCtrlVB
         'Perform the conversion
         lRet = Pdfx1.ConvertPDFToFile()
         ' The error string is read right after the call so that it belongs to this conversion.
-        SErr = Pdfx1.ErrorString()
+        sErr = Pdfx1.ErrorString()
         ConvertPDFToFile = lRet
     End Function
 
